@@ -113,7 +113,6 @@ Public Class QuizTests
                     Next
                 End Sub
             answerer.Start()
-            form.Controls("btnStop").Select()
             DirectCast(form.Controls("btnStop"), Button).PerformClick()
             answerer.Dispose()
 
