@@ -191,4 +191,20 @@ Public Class QuizTests
         Assert.Fail("question 11 never took its 1/N branch")
     End Sub
 
+    <Fact>
+    Public Sub Question48_OffersNoOtherDefinitionOfImpulseAsWrong()
+        Using form = Quiz.Open()
+            For question = 1 To 59
+                NextQuestion(form)
+                If Shown(form, "lblQuestion") = "What is Impulse" Then
+                    Dim wrong = Enumerable.Range(1, 4).Where(Function(i) i <> Tested(form)).Select(Function(i) Box(form, i).Text)
+                    Assert.DoesNotContain("Ft", wrong)
+                    Return
+                End If
+                Answer(form, 1)
+            Next
+        End Using
+        Assert.Fail("question 48 was never asked")
+    End Sub
+
 End Class
