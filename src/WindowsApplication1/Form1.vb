@@ -1097,7 +1097,7 @@ L0:
 
         'POSSIBLE WRONG ANSWER CHOICES!:
         WrongAnswer(48, 1) = "mv + mu"
-        WrongAnswer(48, 2) = "Ft"
+        WrongAnswer(48, 2) = "F/t"
         WrongAnswer(48, 3) = "Fd"
 
 
