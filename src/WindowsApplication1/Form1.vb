@@ -295,7 +295,7 @@ L0:
             AnswerArray(11) = "Vertical stretch. Scale factor " + U1
             WrongAnswer(11, 1) = "Horizontal stretch. Scale factor " + U1
             WrongAnswer(11, 2) = "Vertical stretch. Scale factor 1/" + U1
-            WrongAnswer(11, 3) = "Vertical stretch. Scale factor 1/" + U1
+            WrongAnswer(11, 3) = "Horizontal stretch. Scale factor 1/" + U1
         End If
 
 
