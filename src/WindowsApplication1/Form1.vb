@@ -182,9 +182,12 @@ L0:
         'QUESTION 6:
 
         'GENERATE RANDOMNESS!:
-        R1 = Int((7) * Rnd()) + 2
-        R2 = Int((7) * Rnd()) + 2
-        R3 = Int((7) * Rnd()) + 2
+        Do
+            R1 = Int((7) * Rnd()) + 2
+            R2 = Int((7) * Rnd()) + 2
+            R3 = Int((7) * Rnd()) + 2
+
+        Loop While R2 = R3 'ENSURE UNIQUE VALUES FOR NEW QUESTION AND ANSWER CHOICES!
 
         'CONVERT EVERYTHING TO STRING!:
         U1 = String.Format(R1)
