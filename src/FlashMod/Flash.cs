@@ -628,6 +628,11 @@ namespace FlashMod
             boosted = null;
             standHeight = 0f;
 
+            // Shared materials and persistent lights outlive the scene, so while grayscale is on or
+            // still fading out their originals are written back first. The render settings are the
+            // new scene's, so they are captured just before and RestoreGray leaves them as they are.
+            if (grayApplied) { CaptureEnv(); RestoreGray(); }
+
             // Recorded objects belong to the old scene. Clearing the seen sets lets the next scan
             // record the new scene's lights and materials.
             lights.Clear(); mats.Clear();
@@ -1663,8 +1668,8 @@ namespace FlashMod
         // ---------- grayscale ----------
         void CaptureEnv()
         {
-            // Called only when grayscale starts from zero, so the captured values are never
-            // already gray.
+            // Called when grayscale starts from zero, and by ResetAll just after a scene load, so
+            // the captured values are never already gray.
             origAmb = RenderSettings.ambientLight;
             origSky = RenderSettings.ambientSkyColor;
             origEq = RenderSettings.ambientEquatorColor;
