@@ -242,20 +242,27 @@ namespace Flash
             State = Flasher.States.CONNECTING;
             if (!OpenSerialPort(port))
             {
+                CloseSerialPort();
                 State = Flasher.States.ERROR;
                 ErrorState = Flasher.ErrorStates.DEVICE_NOT_FOUND;
                 throw new System.Exception("Прибор не найден");
             }
 
-            MakeArmInterruptVector();
+            DownloadStatus dloadStatus;
+            try
+            {
+                MakeArmInterruptVector();
 
-            //
-            // Flash
-            //
-            DownloadStatus dloadStatus = DownloadMain();
-
-            // close device port in any case
-            CloseSerialPort();
+                //
+                // Flash
+                //
+                dloadStatus = DownloadMain();
+            }
+            finally
+            {
+                // close device port in any case
+                CloseSerialPort();
+            }
 
             if (State == Flasher.States.CANCELLING)
             {
