@@ -321,7 +321,11 @@ namespace Flash
             ByteCount = 0;
             ProgressValue = 0;
 
-            // do sync up
+            // do sync up, unless cancelled while connecting
+            if (State == Flasher.States.CANCELLING)
+            {
+                return DownloadStatus.ERROR;
+            }
             State = Flasher.States.SYNCHRONIZING;
 
             // obtain the number of used sectors
