@@ -331,7 +331,7 @@ namespace Flash
             // obtain the number of used sectors
             int numSectorUsed = 0;
             while (numSectorUsed < ChipInfo.Layout.Length &&
-                   ChipInfo.Layout[numSectorUsed].Address < LastAddrSeen)
+                   ChipInfo.Layout[numSectorUsed].Address <= LastAddrSeen)
             {
                 numSectorUsed++;
             }
@@ -410,7 +410,7 @@ namespace Flash
             //
 
             Xmited = 0;
-            ByteCount += (((int)LastAddrSeen + ChipInfo.ChunkSize - 1) / ChipInfo.ChunkSize) * ChipInfo.ChunkSize;
+            ByteCount += (((int)LastAddrSeen + ChipInfo.ChunkSize) / ChipInfo.ChunkSize) * ChipInfo.ChunkSize;
             // Write Loop
             for (int numSector = numSectorUsed - 1; numSector >= 0; numSector--)
             {
