@@ -994,6 +994,7 @@ namespace Flash
             }
             catch (Exception e)
             { 
+                State = Flasher.States.INIT;
                 throw new FileNotFoundException(
                     "Не могу считать файл с диска.", fileName, e);
             }
