@@ -1104,11 +1104,12 @@ namespace Flash
                                 if (!Convert.ToBoolean(cksum & 255))
                                 {
                                     ExtendedAddr = Convert.ToUInt32(data << 4);
+                                    return true;
                                 }
                             }
                         }
                     }
-                    return true;
+                    return false;
 
                 // the hex type 04 is for extending the 32-bit address. This address is shifted left 16 bits and 
                 // added into subsequent type 00 records.
@@ -1128,11 +1129,12 @@ namespace Flash
                                 if (!Convert.ToBoolean(cksum & 255))
                                 {
                                     ExtendedAddr = Convert.ToUInt32(data << 16);
+                                    return true;
                                 }
                             }
                         }
                     }
-                    return true;
+                    return false;
 
                 // the hex type 01 record is called “End Of File” and signifies the end of hex records stream.
 
