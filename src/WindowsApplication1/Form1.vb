@@ -23,7 +23,7 @@ Public Class Form1
     ''' gets fresh numbers each time it is shown. All generation must stay above the selection code,
     ''' or the chosen question would show values from the previous click.
     ''' </summary>
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btngenerateNextQuestion.Click
+    Private Sub btngenerateNextQuestion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btngenerateNextQuestion.Click
 
         txtAnswerChoice1.Enabled = True
         txtAnswerChoice2.Enabled = True
