@@ -815,9 +815,9 @@ namespace Flash
                     cksum += CountSum(data);
 
                     // кодируем и отсылаем ее в контроллер
-                    char[] strr = new char[(numBytes+2)/3*4 + 0x01];
-                    UuEncode(strr, data, numBytes);
-                    if (!SendCmd(new string(strr)))
+                    char[] encoded = new char[(numBytes+2)/3*4 + 0x01];
+                    UuEncode(encoded, data, numBytes);
+                    if (!SendCmd(new string(encoded)))
                     {
                         return false;
                     }
