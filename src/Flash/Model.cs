@@ -1072,7 +1072,7 @@ namespace Flash
 
                         if (addr + ExtendedAddr + curLen > LastAddrSeen)
                         {
-                            LastAddrSeen = addr + ExtendedAddr + (uint)curLen;
+                            LastAddrSeen = addr + ExtendedAddr + curLen;
                         }
                         // сдвигаемся вперед
 
